@@ -374,7 +374,7 @@ Public Class mFrmMT0504A
             With .CntHP
                 .mcntHP_Init()
                 .mcntHP_NAME(0) = gHeaderTitle
-                .mcntHP_NAME(1) = gstrName
+                .mcntHP_NAME(1) = gstrIni名称
                 .mcntHP_NAME(2) = gstrVER
 
                 .mcntHP_NAME(3) = "店舗番号:"
@@ -472,6 +472,7 @@ Public Class mFrmMT0504A
             .CntFP.cntsubFP_Disp(1)
 
             .mblnChk_Cancel = False
+            .glngIni担当者 = glngIni担当者
             ' This rewrites the staff code in slot 8 with five-digit padding, replacing the
             ' "####0" form set above. For example, 42 becomes "00042".
             .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
@@ -1280,6 +1281,7 @@ Public Class mFrmMT0504A
 
     End Sub
     Public Sub gFrmプリント範囲_Rbn1Chg(ByVal e As Integer)
+        gintRbn1_Type = e
         Select Case e
             Case 1
 
@@ -1295,6 +1297,7 @@ Public Class mFrmMT0504A
 
     End Sub
     Public Sub gFrmプリント範囲_Rbn2Chg(ByVal e As Integer)
+        gintRbn2_Type = e
         Select Case e
             Case 1
 
@@ -1310,6 +1313,7 @@ Public Class mFrmMT0504A
 
     End Sub
     Public Sub gFrmプリント範囲_Rbn3Chg(ByVal e As Integer)
+        gintRbn3_Type = e
         Select Case e
             Case 1
 

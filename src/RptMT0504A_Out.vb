@@ -663,7 +663,6 @@ Public Class RptMT0504A_Out
        Fields("KOSU").Value = Format(mRow_M("KOSU"), "###,##0")
        Fields("DKINS").Value = Format(mRow_M("DKINS"), "###,##0")
        Fields("UKINS").Value = Format(mRow_M("URKINS"), "###,##0")
-       Fields("UKINS").Value = Format(mRow_M("UKINS"), "###,##0")
        Fields("NEBKS").Value = Format(mRow_M("NEBKS"), "###,##0")
        Fields("URKEIS").Value = Format(mRow_M("URKEIS"), "###,##0")
        Fields("URKEI").Value = Format(mRow_M("URKEI"), "###,##0")

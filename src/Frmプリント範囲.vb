@@ -502,7 +502,11 @@ Namespace Frmプリント範囲
                 Case 13
                     sub担当者入力()
                 Case 5 To 8
+                    ' The output's message stays on the line when the focus goes back to a box.
+                    Dim strMsg As String = CntFP.mcntFPstrMsg
                     RaiseEvent Frmプリント範囲_Disp_New_Go()
+                    CntFP.mcntFPstrMsg = strMsg
+                    CntFP.cntsubFP_Disp(5)
             End Select
         End Sub
 

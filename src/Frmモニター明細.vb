@@ -84,11 +84,19 @@ Namespace Frmモニター明細
             mblnKisetuFree = False
         End Sub
 
-        Private Sub mFrmモニター明細_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ''' <summary>
+        ''' The query runs each time the window is shown (the instance is kept, and Mono raises Shown
+        ''' only the first time).
+        ''' </summary>
+        Private Sub mFrmモニター明細_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+            If Me.Visible = False Then Exit Sub
             Me.Opacity = If(gblnFrmDisp, 1, 0)
-            Me.Refresh()
-            subデータ取得()
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(
+                Sub()
+                    Me.Refresh()
+                    subデータ取得()
+                    Me.Close()
+                End Sub))
         End Sub
 
 #Region "検索"

@@ -509,6 +509,8 @@ Public Class mFrmMT0504A
             SubgdtbTender_Set()
 
             .ShowDialog()
+            ' A disabled form ignores Close under Mono, and the designer makes this one disabled.
+            Me.Enabled = True
             Me.Close()
         End With
 

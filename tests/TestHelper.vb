@@ -1,5 +1,7 @@
 Imports Mono.Data.Sqlite
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Starts the program as Main does, on a fresh copy of the sample database and the shipped settings
 ''' beside the tests (the console runner runs from this folder, so it is the program's StartupPath).
@@ -60,11 +62,13 @@ Module TestHelper
     ''' </summary>
     Public Sub subRun(ByVal actStep As Action)
         Dim oFault As Exception = Nothing
+        Dim blnShown As Boolean = False
         Dim frm As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
         AddHandler frm.Frmプリント範囲_ShownGo,
             Sub()
                 frm.BeginInvoke(New Action(
                     Sub()
+                        blnShown = True
                         Try
                             actStep()
                         Catch ex As Exception
@@ -74,29 +78,32 @@ Module TestHelper
                     End Sub))
             End Sub
         mFrmMT0504A.Main()
+        Assert.True(blnShown, "the dialog was not shown")
         If oFault IsNot Nothing Then Throw New Exception(oFault.ToString, oFault)
     End Sub
 
     ''' <summary>
-    ''' A key pressed in the dialog.
+    ''' A key pressed in the dialog (it previews the keys of its boxes).
     ''' </summary>
     Public Sub subKey(ByVal frm As Form, ByVal keyData As Keys)
-        GetType(Form).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, New Object() {Message.Create(frm.Handle, &H100, IntPtr.Zero, IntPtr.Zero), keyData})
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, New Object() {New KeyEventArgs(keyData)})
     End Sub
 
     ''' <summary>
-    ''' The text of the message box the next step shows, which is closed at once.
+    ''' Runs the step; the first window of type strType that it opens is handed to actForm (which
+    ''' answers and closes it). Returns the window's message text where it has one.
     ''' </summary>
-    Public Function fncMsgBox(ByVal actStep As Action) As String
+    Public Function fncModal(ByVal strType As String, ByVal actForm As Action(Of Form), ByVal actStep As Action) As String
         Dim strText As String = Nothing
-        Dim tmr As New Timer With {.Interval = 200}
+        Dim tmr As New Timer With {.Interval = 100}
         AddHandler tmr.Tick,
             Sub()
                 For Each frm As Form In Application.OpenForms
-                    If frm.GetType.Name = "MessageBoxForm" Then
-                        strText = String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text))
-                        frm.Close()
+                    If frm.GetType.Name = strType AndAlso frm.Visible Then
                         tmr.Stop()
+                        Dim fld As Reflection.FieldInfo = frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                        If fld IsNot Nothing Then strText = CStr(fld.GetValue(frm))
+                        actForm(frm)
                         Exit For
                     End If
                 Next
@@ -105,5 +112,17 @@ Module TestHelper
         actStep()
         tmr.Stop()
         Return strText
+    End Function
+
+    ''' <summary>
+    ''' The control of the window (or its children) that shows strText.
+    ''' </summary>
+    Public Function fncControl(Of T As Control)(ByVal ctlParent As Control, Optional ByVal strText As String = Nothing) As T
+        For Each ctl As Control In ctlParent.Controls
+            If TypeOf ctl Is T AndAlso (strText Is Nothing OrElse ctl.Text = strText) Then Return CType(ctl, T)
+            Dim ctlFound As T = fncControl(Of T)(ctl, strText)
+            If ctlFound IsNot Nothing Then Return ctlFound
+        Next
+        Return Nothing
     End Function
 End Module

@@ -6,7 +6,6 @@ Public Class StartTests
     <Fact>
     Public Sub Start_ShowsTheDefaultDefinition_WritesItAndReadsItBack()
         subInit()
-        File.Delete(str画面定義)
         subRun(
             Sub()
                 With gFrmプリント範囲
@@ -31,8 +30,7 @@ Public Class StartTests
 
         ' The next start reads the file: an edited caption shows.
         Dim enc As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
-        File.WriteAllText(str画面定義, File.ReadAllText(str画面定義, enc).Replace("売上店舗*:", "販売店舗*:"), enc)
-        subInit()
+        subInit(, File.ReadAllText(str画面定義, enc).Replace("売上店舗*:", "販売店舗*:"))
         subRun(Sub() Assert.Equal("販売店舗*:", gudt項目Data(1).mstrName.Trim))
     End Sub
 

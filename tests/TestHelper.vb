@@ -25,10 +25,10 @@ Module TestHelper
     End Class
 
     ''' <summary>
-    ''' Sample database, settings and fresh shared objects (the program's exit drops them), then the
-    ''' extra SQL of the test.
+    ''' Sample database with the extra SQL of the test, the shipped settings, the screen definition
+    ''' given (else none: the start writes the default) and fresh shared objects (the exit drops them).
     ''' </summary>
-    Public Sub subInit(Optional ByVal strSQL As String = "")
+    Public Sub subInit(Optional ByVal strSQL As String = "", Optional ByVal str定義 As String = Nothing)
         Dim strDb As String = Path.Combine(strBin, "MT0504A.db")
         If File.Exists(strDb) Then File.Delete(strDb)
         Using cnn As New SqliteConnection("Data Source=" & strDb)
@@ -39,6 +39,8 @@ Module TestHelper
             If strSQL <> "" Then Call New SqliteCommand(strSQL, cnn).ExecuteNonQuery()
         End Using
         File.Copy(Path.Combine(strRoot, "src", "INI", "初期設定.xml"), str初期設定, True)
+        File.Delete(str画面定義)
+        If str定義 IsNot Nothing Then File.WriteAllText(str画面定義, str定義, Text.Encoding.GetEncoding("Shift_JIS"))
         gobjCommDB = New clsCommDB_Test
         gobjTenpo = New clsTENPO.mclsTENPO
         gobjBumon = New clsBUMON.mclsBUMON
@@ -81,6 +83,18 @@ Module TestHelper
         Assert.True(blnShown, "the dialog was not shown")
         If oFault IsNot Nothing Then Throw New Exception(oFault.ToString, oFault)
     End Sub
+
+    ''' <summary>
+    ''' The default screen definition that a start writes, with the replacements (old, new, ...).
+    ''' </summary>
+    Public Function fnc画面定義(ByVal ParamArray strReplace() As String) As String
+        subInit()
+        subRun(Sub() Return)
+        fnc画面定義 = File.ReadAllText(str画面定義, Text.Encoding.GetEncoding("Shift_JIS"))
+        For i As Integer = 0 To strReplace.Length - 1 Step 2
+            fnc画面定義 = fnc画面定義.Replace(strReplace(i), strReplace(i + 1))
+        Next
+    End Function
 
     ''' <summary>
     ''' A key pressed in the dialog (it previews the keys of its boxes).

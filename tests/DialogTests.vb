@@ -1,0 +1,105 @@
+Imports DataDynamics.ActiveReports
+
+''' <summary>
+''' The dialog's own keys and selections: Shift+F1 担当者, Shift+F5 設定, free selections, radio groups.
+''' </summary>
+Public Class DialogTests
+
+    <Fact>
+    Public Sub ShiftF1_ChangesTheStaff_WhichTheSettingsKeepAtExit()
+        subInit()
+        subRun(
+            Sub()
+                fncModal("Form",
+                    Sub(f)
+                        fncControl(Of System.Windows.Forms.TextBox)(f).Text = "42"
+                        fncControl(Of Button)(f, "OK").PerformClick()
+                    End Sub,
+                    Sub() subKey(gFrmプリント範囲, Keys.F1 Or Keys.Shift))
+                Assert.Equal("00042", gFrmプリント範囲.CntHP.mcntHP_NAME(8))
+                fncModal("Form",
+                    Sub(f)
+                        fncControl(Of System.Windows.Forms.TextBox)(f).Text = "7"
+                        fncControl(Of Button)(f, "OK").PerformClick()
+                    End Sub,
+                    Sub() subKey(gFrmプリント範囲, Keys.F1 Or Keys.Shift))
+                Assert.Equal("00007", gFrmプリント範囲.CntHP.mcntHP_NAME(8))
+            End Sub)
+        Assert.Contains("<Xml担当者>00007</Xml担当者>", File.ReadAllText(str初期設定))
+    End Sub
+
+    <Fact>
+    Public Sub ShiftF5_SetsThePrinter_ForF6AndTheNextStart()
+        Dim strSpool As String = Path.Combine(strBin, "spool", "倉庫プリンター")
+        If Directory.Exists(strSpool) Then Directory.Delete(strSpool, True)
+        subInit()
+        subRun(
+            Sub()
+                fncModal("FrmMT0504A_設定",
+                    Sub(f)
+                        fncControl(Of ComboBox)(f).Text = "倉庫プリンター"
+                        fncControl(Of Button)(f, "OK").PerformClick()
+                    End Sub,
+                    Sub() subKey(gFrmプリント範囲, Keys.F5 Or Keys.Shift))
+                Assert.Equal("倉庫プリンター", gFrmプリント範囲.CntHP.mcntHP_NAME(11))
+                DataTests.sub条件("1-1", "2026/12/14-2026/12/14")
+                subKey(gFrmプリント範囲, Keys.F6)
+            End Sub)
+        Assert.Single(Directory.GetFiles(strSpool, "*.png"))
+        subInit(, File.ReadAllText(str画面定義, Text.Encoding.GetEncoding("Shift_JIS")))
+        subRun(Sub() Assert.Equal("倉庫プリンター", gFrmプリント範囲.CntHP.mcntHP_NAME(11)))
+    End Sub
+
+    <Fact>
+    Public Sub FreeSelection_OfStores_ReachesTheQueryAndTheReport()
+        subInit(, fnc画面定義("Dummy,売上店舗*:     ,0001", "Dummy,売上店舗*:     ,0010"))
+        subRun(
+            Sub()
+                With gFrmプリント範囲
+                    Assert.False(.txt店舗From.Visible)
+                    DataTests.sub条件("0-0", "2026/12/14-2026/12/15")
+                    fncModal("mFrm自由選択",
+                        Sub(f)
+                            Dim clb As CheckedListBox = fncControl(Of CheckedListBox)(f)
+                            Assert.Equal({"1:本店", "2:駅前店", "3:郊外店"}, clb.Items.Cast(Of String))
+                            clb.SetItemChecked(0, True)
+                            clb.SetItemChecked(1, True)
+                            fncControl(Of Button)(f, "OK").PerformClick()
+                        End Sub,
+                        Sub() fncControl(Of Button)(gFrmプリント範囲, "自由選択").PerformClick())
+                    subKey(gFrmプリント範囲, Keys.F8)
+                    Assert.Equal({1, 2}, gDBTableM.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("TENPO"))).Distinct)
+
+                    ' Only store 3, which has no slips: nothing is found.
+                    .gFrm店舗選択.mudtTENPO_SET(0).blnTSEL = False
+                    .gFrm店舗選択.mudtTENPO_SET(1).blnTSEL = False
+                    .gFrm店舗選択.mudtTENPO_SET(2).blnTSEL = True
+                    fncModal("MessageBoxForm", Sub(f) f.Close(), Sub() subKey(gFrmプリント範囲, Keys.F8))
+                    Assert.Equal(0, gDBTableM.Rows.Count)
+
+                    gcntFP = .CntFP
+                    Dim rpt As New RptMT0504A_Out
+                    rpt.Run()
+                    Assert.Equal("自由選択", CType(rpt.Sections("GrpHTENPO").Controls(33), TextControl).Text)
+                End With
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RadioGroup_TheChosenPeriodReachesTheReport()
+        subInit(, fnc画面定義("　Dummy,0,期間指定", "　Dummy,1,期間指定"))
+        subRun(
+            Sub()
+                fncControl(Of RadioButton)(gFrmプリント範囲, "月　次").Checked = True
+                Assert.Equal(3, gintRbn2_Type)
+                DataTests.sub条件("1-1", "2026/12/14-2026/12/14")
+                subKey(gFrmプリント範囲, Keys.F8)
+                gcntFP = gFrmプリント範囲.CntFP
+                Dim rpt As New RptMT0504A_Out
+                rpt.Run()
+                Dim strLbl11 As String = CType(rpt.Sections("GrpHTENPO").Controls(65), TextControl).Text
+                Assert.StartsWith("期間指定", strLbl11)
+                Assert.EndsWith("  月　次", strLbl11)
+            End Sub)
+    End Sub
+End Class

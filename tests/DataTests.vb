@@ -33,6 +33,9 @@ Public Class DataTests
             Sub()
                 strLines = fncCSV("1-1", "2026/12/14-2026/12/14")
                 Assert.Equal("ＣＳＶ書出しを終了しました。", gFrmプリント範囲.CntFP.mcntFPstrMsg)
+                ' F3 中止 clears the message.
+                subKey(gFrmプリント範囲, Keys.F3)
+                Assert.Equal("", gFrmプリント範囲.CntFP.mcntFPstrMsg)
             End Sub)
         Assert.Equal({"売上モニター(MT0504A)", "",
             "店舗コード,店舗名称,伝票日付,時刻,Reg,伝票番号,区分,得意先,販売者,エラー,行,商品コード,仕入先,部門,名　称,数量,原単価,売単価,値引,売上合計,税抜売上,原価合計,担当者,客層コード,客層,",

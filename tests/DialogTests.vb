@@ -10,22 +10,26 @@ Public Class DialogTests
         subInit()
         subRun(
             Sub()
-                fncModal("Form",
-                    Sub(f)
-                        fncControl(Of System.Windows.Forms.TextBox)(f).Text = "42"
-                        fncControl(Of Button)(f, "OK").PerformClick()
-                    End Sub,
-                    Sub() subKey(gFrmプリント範囲, Keys.F1 Or Keys.Shift))
+                sub担当者("42")
                 Assert.Equal("00042", gFrmプリント範囲.CntHP.mcntHP_NAME(8))
-                fncModal("Form",
-                    Sub(f)
-                        fncControl(Of System.Windows.Forms.TextBox)(f).Text = "7"
-                        fncControl(Of Button)(f, "OK").PerformClick()
-                    End Sub,
-                    Sub() subKey(gFrmプリント範囲, Keys.F1 Or Keys.Shift))
+                sub担当者("7")
+                Assert.Equal("00007", gFrmプリント範囲.CntHP.mcntHP_NAME(8))
+                sub担当者("abc")
                 Assert.Equal("00007", gFrmプリント範囲.CntHP.mcntHP_NAME(8))
             End Sub)
         Assert.Contains("<Xml担当者>00007</Xml担当者>", File.ReadAllText(str初期設定))
+    End Sub
+
+    ''' <summary>
+    ''' Shift+F1 and the staff code typed into the box it asks with.
+    ''' </summary>
+    Private Sub sub担当者(ByVal strCode As String)
+        fncModal("Form",
+            Sub(f)
+                fncControl(Of System.Windows.Forms.TextBox)(f).Text = strCode
+                fncControl(Of Button)(f, "OK").PerformClick()
+            End Sub,
+            Sub() subKey(gFrmプリント範囲, Keys.F1 Or Keys.Shift))
     End Sub
 
     <Fact>

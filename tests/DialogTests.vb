@@ -81,10 +81,7 @@ Public Class DialogTests
                     fncModal("MessageBoxForm", Sub(f) f.Close(), Sub() subKey(gFrmプリント範囲, Keys.F8))
                     Assert.Equal(0, gDBTableM.Rows.Count)
 
-                    gcntFP = .CntFP
-                    Dim rpt As New RptMT0504A_Out
-                    rpt.Run()
-                    Assert.Equal("自由選択", CType(rpt.Sections("GrpHTENPO").Controls(33), TextControl).Text)
+                    Assert.Equal("自由選択", CType(fncReport().Sections("GrpHTENPO").Controls(33), TextControl).Text)
                 End With
             End Sub)
     End Sub
@@ -98,10 +95,7 @@ Public Class DialogTests
                 Assert.Equal(3, gintRbn2_Type)
                 DataTests.sub条件("1-1", "2026/12/14-2026/12/14")
                 subKey(gFrmプリント範囲, Keys.F8)
-                gcntFP = gFrmプリント範囲.CntFP
-                Dim rpt As New RptMT0504A_Out
-                rpt.Run()
-                Dim strLbl11 As String = CType(rpt.Sections("GrpHTENPO").Controls(65), TextControl).Text
+                Dim strLbl11 As String = CType(fncReport().Sections("GrpHTENPO").Controls(65), TextControl).Text
                 Assert.StartsWith("期間指定", strLbl11)
                 Assert.EndsWith("  月　次", strLbl11)
             End Sub)

@@ -5,15 +5,6 @@ Imports DataDynamics.ActiveReports
 ''' </summary>
 Public Class ReportTests
 
-    ''' <summary>
-    ''' The report on the data of the last output, run as mFrmRptPrint runs it.
-    ''' </summary>
-    Private Function fncReport() As RptMT0504A_Out
-        gcntFP = gFrmプリント範囲.CntFP
-        fncReport = New RptMT0504A_Out
-        fncReport.Run()
-    End Function
-
     Private Function fncTexts(ByVal rpt As RptMT0504A_Out) As List(Of String)
         Return rpt.Document.Pages.SelectMany(Function(p) p.Items).Select(Function(it) it.Text).Where(Function(s) s <> "").ToList
     End Function

@@ -97,6 +97,15 @@ Module TestHelper
     End Function
 
     ''' <summary>
+    ''' The report on the data of the last output, run as mFrmRptPrint runs it.
+    ''' </summary>
+    Public Function fncReport() As RptMT0504A_Out
+        gcntFP = gFrmプリント範囲.CntFP
+        fncReport = New RptMT0504A_Out
+        fncReport.Run()
+    End Function
+
+    ''' <summary>
     ''' A key pressed in the dialog (it previews the keys of its boxes).
     ''' </summary>
     Public Sub subKey(ByVal frm As Form, ByVal keyData As Keys)

@@ -86,7 +86,8 @@ Namespace Frmモニター明細
 
         ''' <summary>
         ''' The query runs each time the window is shown (the instance is kept, and Mono raises Shown
-        ''' only the first time).
+        ''' only the first time). The result ends the window: Mono drops Close while another modal
+        ''' window, such as the print-range dialog after a focus change, is active.
         ''' </summary>
         Private Sub mFrmモニター明細_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
             If Me.Visible = False Then Exit Sub
@@ -95,7 +96,7 @@ Namespace Frmモニター明細
                 Sub()
                     Me.Refresh()
                     subデータ取得()
-                    Me.Close()
+                    Me.DialogResult = DialogResult.OK
                 End Sub))
         End Sub
 

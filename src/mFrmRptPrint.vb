@@ -99,18 +99,17 @@ Public Class mFrmRptPrint
                         strPrinter = gstrIniプリンター
                     End If
                     mrptOut.Document.Print(strPrinter)
-                    Me.Close()
+                    ' The result ends the modal window; Mono drops Close while another modal window is active.
+                    Me.DialogResult = DialogResult.OK
                 Case 3 'ＰＤＦ書出し
                     mrptOut.Document.ExportPdf(gobjCommDB.mstrCSV_Write_File_Name)
-                    Me.Close()
-                Case Else
-                    Me.Close()
+                    Me.DialogResult = DialogResult.OK
             End Select
 
         Catch oExcept As Exception
             gobjCommDB.psbログ出力ERR(gstrPGMID, "帳票出力エラー " & oExcept.Message, Nothing)
             MsgBox(oExcept.Message)
-            Me.Close()
+            Me.DialogResult = DialogResult.Abort
         Finally
             Me.Cursor = System.Windows.Forms.Cursors.Default
         End Try

@@ -170,7 +170,7 @@ Public Class clsCommDB
     ''' Asks for the file to write. mintCSV_Write_Status: 0 chosen (mstrCSV_Write_Path becomes its
     ''' folder), 1 cancelled, 2 the name does not end with mstrCSV_Write_Filter_Chk, 9 an error.
     ''' </summary>
-    Public Overridable Sub pfcCSV_Write_Main()
+    Public Sub pfcCSV_Write_Main()
         Try
             Using dlg As New SaveFileDialog
                 dlg.Title = mstrCSV_Write_Title

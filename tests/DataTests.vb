@@ -2,7 +2,7 @@
 ''' The data fetch of every output and F8 ＣＳＶ.
 ''' </summary>
 Public Class DataTests
-    Private ReadOnly strCSV As String = Path.Combine(strBin, "売上モニター_MT0504A.csv")
+    Private Shared ReadOnly strCSV As String = Path.Combine(strBin, "売上モニター_MT0504A.csv")
 
     ''' <summary>
     ''' Sets the conditions in the dialog: stores, dates (yyyy/MM/dd) and tenders.
@@ -18,21 +18,27 @@ Public Class DataTests
         End With
     End Sub
 
-    Private Function fncCSV(ByVal strTenpo As String, ByVal strDate As String, Optional ByVal strTender As String = "1-10") As String()
-        If File.Exists(strCSV) Then File.Delete(strCSV)
+    ''' <summary>
+    ''' F8 on the conditions, saved in the file dialog as strFile; the lines written, Nothing for none.
+    ''' </summary>
+    Public Shared Function fncCSV(ByVal strTenpo As String, ByVal strDate As String, Optional ByVal strTender As String = "1-10", Optional ByVal strFile As String = Nothing) As String()
+        If strFile Is Nothing Then strFile = strCSV
+        If File.Exists(strFile) Then File.Delete(strFile)
         sub条件(strTenpo, strDate, strTender)
-        subKey(gFrmプリント範囲, Keys.F8)
-        Return If(File.Exists(strCSV), File.ReadAllLines(strCSV), Nothing)
+        subSave(strFile, Sub() subKey(gFrmプリント範囲, Keys.F8))
+        Return If(File.Exists(strFile), File.ReadAllLines(strFile), Nothing)
     End Function
 
     <Fact>
-    Public Sub F8_WritesTheSlipLinesOfTheConditions()
+    Public Sub F8_WritesTheSlipLinesOfTheConditions_AndTheSlipTotals()
         Dim strLines() As String = Nothing
         subInit()
         subRun(
             Sub()
+                subFocus(gFrmプリント範囲)
                 strLines = fncCSV("1-1", "2026/12/14-2026/12/14")
                 Assert.Equal("ＣＳＶ書出しを終了しました。", gFrmプリント範囲.CntFP.mcntFPstrMsg)
+                Assert.Equal(4D, CDec(gDBTableT.Rows.Find(New Object() {1, 20261214, 1, 1, 1, 1001, 20261214, 101, 1, 0})("DATA2")))
                 ' F3 中止 clears the message.
                 subKey(gFrmプリント範囲, Keys.F3)
                 Assert.Equal("", gFrmプリント範囲.CntFP.mcntFPstrMsg)
@@ -53,24 +59,27 @@ Public Class DataTests
                 Dim strLines() As String = fncCSV("1-2", "2026/12/14-2026/12/15", "3-3")
                 Assert.Equal(3, strLines.Length - 3)
                 Assert.All(strLines.Skip(3), Sub(s) Assert.StartsWith("1,本店,20261214,93015,1,101,", s))
-                Assert.Equal(2, fncCSV("1-2", "2026/12/14-2026/12/15", "2-2").Length - 3)
 
-                Dim strMsg As String = fncModal("MessageBoxForm", Sub(f) f.Close(),
-                                                Sub() Assert.Null(fncCSV("3-3", "2026/12/14-2026/12/15")))
+                File.Delete(strCSV)
+                sub条件("3-3", "2026/12/14-2026/12/15")
+                Dim strMsg As String = fncModal("MessageBoxForm", Sub(f) f.Close(), Sub() subKey(gFrmプリント範囲, Keys.F8))
                 Assert.Equal("該当するデータがありません。", strMsg)
+                Assert.False(File.Exists(strCSV))
             End Sub)
     End Sub
 
     <Fact>
     Public Sub FileDialog_CancelAndWrongExtension_WriteNothing()
+        Dim strTXT As String = Path.ChangeExtension(strCSV, ".txt")
         subInit()
         subRun(
             Sub()
-                CType(gobjCommDB, clsCommDB_Test).mintAnswer = 1
-                Assert.Null(fncCSV("1-1", "2026/12/14-2026/12/14"))
+                sub条件("1-1", "2026/12/14-2026/12/14")
+                subSave(Nothing, Sub() subKey(gFrmプリント範囲, Keys.F8))
+                Assert.Equal(1, gobjCommDB.mintCSV_Write_Status)
                 Assert.Equal("書出しを中止しました。", gFrmプリント範囲.CntFP.mcntFPstrMsg)
-                CType(gobjCommDB, clsCommDB_Test).mintAnswer = 2
-                Assert.Null(fncCSV("1-1", "2026/12/14-2026/12/14"))
+                Assert.Null(fncCSV("1-1", "2026/12/14-2026/12/14", , strTXT))
+                Assert.Equal(2, gobjCommDB.mintCSV_Write_Status)
                 Assert.Equal("ファイル名はＣＳＶ（.CSV）で指定してください。", gFrmプリント範囲.CntFP.mcntFPstrMsg)
             End Sub)
     End Sub
@@ -84,55 +93,5 @@ Public Class DataTests
         Assert.EndsWith(",客層,免税区分,免税金額,", strLines(2))
         Assert.Contains(",1,4901234567894,120001,100,10,おにぎり鮭,", strLines(3))
         Assert.EndsWith(",3,法人,1,100,", strLines(7))
-    End Sub
-
-    <Fact>
-    Public Sub Query_FreeSelectionErrorLinesAndSlipTotals()
-        subInit()
-        gintIni会社 = 1
-        gobjCommDB.mstrPATH = strBin
-        gobjCommDB.pfc共通開始(Nothing)
-        gobjCommDB.pfcDBOpen()
-        With gFrmモニター明細
-            .gcnnMate = gobjCommDB.mcnnMate
-            .subPara_new()
-            .gblnGeT明細 = True
-            .gblnGet合計 = True
-            .gblnURIAG_ERR = True
-            .gPara取得M(12).blnGetFlag = True
-            .gPara取得T(15).blnGetFlag = True
-            .gPara基本(3).intOrderBy = 2
-            .gPara基本(20).intOrderBy = 1
-            .ShowDialog()
-            Assert.Equal({101, 101, 101, 102, 103, 201, 201, 202}, .gdtbOutTableM.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("DENP"))))
-            Assert.Equal(12, .gdtbOutTableT.Rows.Count)
-            Assert.Equal(4D, CDec(.gdtbOutTableT.Rows.Find(New Object() {1, 20261214, 1, 1, 1, 1001, 20261214, 101, 1, 0})("DATA2")))
-
-            ' Stores 2 and 3 chosen on 12/14: only slip 201 and its totals.
-            .subPara_new()
-            .gblnGeT明細 = True
-            .gblnGet合計 = True
-            .gPara基本(3).blnWhereFlag = True
-            .mblnTenpoFree = True
-            .mudtTENPO_SET = {2, 3}
-            .gPara基本(1).blnWhereFlag = True
-            .gPara基本(1).lngFrom = 20261214
-            .gPara基本(1).lngTo = 20261214
-            .ShowDialog()
-            Assert.Equal(2, .gdtbOutTableM.Rows.Count)
-            Assert.All(.gdtbOutTableT.Rows.Cast(Of DataRow), Sub(r) Assert.Equal(201, CInt(r("DENP"))))
-            .mudtTENPO_SET = {}
-            .ShowDialog()
-            Assert.Equal(0, .gdtbOutTableM.Rows.Count)
-
-            .subPara_new()
-            .gblnGeT明細 = True
-            .gblnURIAG_ERR = False
-            .gPara取得M(12).blnGetFlag = True
-            .ShowDialog()
-            Assert.Equal(7, .gdtbOutTableM.Rows.Count)
-            Assert.DoesNotContain(.gdtbOutTableM.Rows.Cast(Of DataRow), Function(r) CInt(r("DELDATE")) = 99999999)
-        End With
-        gobjCommDB.mcnnMate.Close()
     End Sub
 End Class

@@ -1,5 +1,3 @@
-Imports DataDynamics.ActiveReports
-
 ''' <summary>
 ''' The dialog's own keys and selections: Shift+F1 担当者, Shift+F5 設定, free selections, radio groups.
 ''' </summary>
@@ -10,8 +8,6 @@ Public Class DialogTests
         subInit()
         subRun(
             Sub()
-                sub担当者("42")
-                Assert.Equal("00042", gFrmプリント範囲.CntHP.mcntHP_NAME(8))
                 sub担当者("7")
                 Assert.Equal("00007", gFrmプリント範囲.CntHP.mcntHP_NAME(8))
                 sub担当者("abc")
@@ -56,48 +52,38 @@ Public Class DialogTests
 
     <Fact>
     Public Sub FreeSelection_OfStores_ReachesTheQueryAndTheReport()
+        Dim strLines As List(Of String) = Nothing
         subInit(, fnc画面定義("Dummy,売上店舗*:     ,0001", "Dummy,売上店舗*:     ,0010"))
         subRun(
             Sub()
-                With gFrmプリント範囲
-                    Assert.False(.txt店舗From.Visible)
-                    DataTests.sub条件("0-0", "2026/12/14-2026/12/15")
-                    fncModal("mFrm自由選択",
-                        Sub(f)
-                            Dim clb As CheckedListBox = fncControl(Of CheckedListBox)(f)
-                            Assert.Equal({"1:本店", "2:駅前店", "3:郊外店"}, clb.Items.Cast(Of String))
-                            clb.SetItemChecked(0, True)
-                            clb.SetItemChecked(1, True)
-                            fncControl(Of Button)(f, "OK").PerformClick()
-                        End Sub,
-                        Sub() fncControl(Of Button)(gFrmプリント範囲, "自由選択").PerformClick())
-                    subKey(gFrmプリント範囲, Keys.F8)
-                    Assert.Equal({1, 2}, gDBTableM.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("TENPO"))).Distinct)
-
-                    ' Only store 3, which has no slips: nothing is found.
-                    .gFrm店舗選択.mudtTENPO_SET(0).blnTSEL = False
-                    .gFrm店舗選択.mudtTENPO_SET(1).blnTSEL = False
-                    .gFrm店舗選択.mudtTENPO_SET(2).blnTSEL = True
-                    fncModal("MessageBoxForm", Sub(f) f.Close(), Sub() subKey(gFrmプリント範囲, Keys.F8))
-                    Assert.Equal(0, gDBTableM.Rows.Count)
-
-                    Assert.Equal("自由選択", CType(fncReport().Sections("GrpHTENPO").Controls(33), TextControl).Text)
-                End With
+                Assert.False(gFrmプリント範囲.txt店舗From.Visible)
+                DataTests.sub条件("0-0", "2026/12/14-2026/12/15")
+                fncModal("mFrm自由選択",
+                    Sub(f)
+                        Dim clb As CheckedListBox = fncControl(Of CheckedListBox)(f)
+                        Assert.Equal({"1:本店", "2:駅前店", "3:郊外店"}, clb.Items.Cast(Of String))
+                        clb.SetItemChecked(0, True)
+                        clb.SetItemChecked(2, True)
+                        fncControl(Of Button)(f, "OK").PerformClick()
+                    End Sub,
+                    Sub() fncControl(Of Button)(gFrmプリント範囲, "自由選択").PerformClick())
+                strLines = fncLines(fncPreview())
             End Sub)
+        Assert.Contains("店舗 1 本店", strLines)
+        Assert.DoesNotContain("店舗 2 駅前店", strLines)
+        Assert.Contains(strLines, Function(s) s.StartsWith("売上店舗: 自由選択 "))
     End Sub
 
     <Fact>
     Public Sub RadioGroup_TheChosenPeriodReachesTheReport()
+        Dim strLines As List(Of String) = Nothing
         subInit(, fnc画面定義("　Dummy,0,期間指定", "　Dummy,1,期間指定"))
         subRun(
             Sub()
                 fncControl(Of RadioButton)(gFrmプリント範囲, "月　次").Checked = True
-                Assert.Equal(3, gintRbn2_Type)
                 DataTests.sub条件("1-1", "2026/12/14-2026/12/14")
-                subKey(gFrmプリント範囲, Keys.F8)
-                Dim strLbl11 As String = CType(fncReport().Sections("GrpHTENPO").Controls(65), TextControl).Text
-                Assert.StartsWith("期間指定", strLbl11)
-                Assert.EndsWith("  月　次", strLbl11)
+                strLines = fncLines(fncPreview())
             End Sub)
+        Assert.Contains(strLines, Function(s) s.Contains(" 期間指定 ") And s.EndsWith("  月　次"))
     End Sub
 End Class

@@ -1,4 +1,5 @@
 Imports Mono.Data.Sqlite
+Imports DataDynamics.ActiveReports
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -11,18 +12,6 @@ Module TestHelper
     Public ReadOnly strRoot As String = Path.GetFullPath(Path.Combine(strBin, "..", "..", "..", ".."))
     Public ReadOnly str初期設定 As String = Path.Combine(strBin, "INI", "初期設定.xml")
     Public ReadOnly str画面定義 As String = Path.Combine(strBin, "INI", "MT0504A_売上モニター.xml")
-
-    ''' <summary>
-    ''' The file dialog answers with a file in the test folder (the only stand-in of the tests).
-    ''' </summary>
-    Public Class clsCommDB_Test
-        Inherits clsCommDB
-        Public mintAnswer As Integer = 0
-        Public Overrides Sub pfcCSV_Write_Main()
-            mstrCSV_Write_File_Name = Path.Combine(strBin, mstrCSV_Write_Name)
-            mintCSV_Write_Status = mintAnswer
-        End Sub
-    End Class
 
     ''' <summary>
     ''' Sample database with the extra SQL of the test, the shipped settings, the screen definition
@@ -41,7 +30,7 @@ Module TestHelper
         File.Copy(Path.Combine(strRoot, "src", "INI", "初期設定.xml"), str初期設定, True)
         File.Delete(str画面定義)
         If str定義 IsNot Nothing Then File.WriteAllText(str画面定義, str定義, Text.Encoding.GetEncoding("Shift_JIS"))
-        gobjCommDB = New clsCommDB_Test
+        gobjCommDB = New clsCommDB
         gobjTenpo = New clsTENPO.mclsTENPO
         gobjBumon = New clsBUMON.mclsBUMON
         gobjTanto = New clsTANTO.mclsTANTO
@@ -97,45 +86,77 @@ Module TestHelper
     End Function
 
     ''' <summary>
-    ''' The report on the data of the last output, run as mFrmRptPrint runs it.
+    ''' A key pressed in the dialog (it previews the keys of its boxes) or in one of its boxes.
     ''' </summary>
-    Public Function fncReport() As RptMT0504A_Out
-        gcntFP = gFrmプリント範囲.CntFP
-        fncReport = New RptMT0504A_Out
-        fncReport.Run()
+    Public Sub subKey(ByVal ctl As Control, ByVal keyData As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, New Object() {New KeyEventArgs(keyData)})
+    End Sub
+
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Function XSetInputFocus(ByVal display As IntPtr, ByVal window As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
     End Function
 
     ''' <summary>
-    ''' A key pressed in the dialog (it previews the keys of its boxes).
+    ''' The window system gives the form the focus, as a click on its title does (XSetInputFocus on
+    ''' its top-level window; Form.Activate asks a window manager, and there is none here).
     ''' </summary>
-    Public Sub subKey(ByVal frm As Form, ByVal keyData As Keys)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, New Object() {New KeyEventArgs(keyData)})
+    Public Sub subFocus(ByVal frm As Form)
+        Dim asm As Reflection.Assembly = GetType(Form).Assembly
+        Dim flg As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public
+        Dim objHwnd As Object = asm.GetType("System.Windows.Forms.Hwnd").GetMethod("ObjectFromHandle", flg).Invoke(Nothing, New Object() {frm.Handle})
+        XSetInputFocus(CType(asm.GetType("System.Windows.Forms.XplatUIX11").GetField("DisplayHandle", flg).GetValue(Nothing), IntPtr),
+                       CType(objHwnd.GetType.GetField("whole_window", flg).GetValue(objHwnd), IntPtr), 2, IntPtr.Zero)
+        Threading.Thread.Sleep(200)
+        Application.DoEvents()
     End Sub
 
     ''' <summary>
     ''' Runs the step; the first window of type strType that it opens is handed to actForm (which
-    ''' answers and closes it). Returns the window's message text where it has one.
+    ''' answers and closes it). Returns the window's message text where it has one. Fails when the
+    ''' window does not appear within 10 s: from then on every window that the step opens is ended.
     ''' </summary>
     Public Function fncModal(ByVal strType As String, ByVal actForm As Action(Of Form), ByVal actStep As Action) As String
         Dim strText As String = Nothing
+        Dim blnFound As Boolean = False
+        Dim intTicks As Integer = 0
         Dim tmr As New Timer With {.Interval = 100}
         AddHandler tmr.Tick,
             Sub()
-                For Each frm As Form In Application.OpenForms
-                    If frm.GetType.Name = strType AndAlso frm.Visible Then
+                intTicks += 1
+                For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
+                    If intTicks <= 100 AndAlso frm.GetType.Name = strType AndAlso frm.Visible Then
                         tmr.Stop()
+                        blnFound = True
                         Dim fld As Reflection.FieldInfo = frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                         If fld IsNot Nothing Then strText = CStr(fld.GetValue(frm))
                         actForm(frm)
-                        Exit For
+                        Exit Sub
+                    ElseIf intTicks > 100 AndAlso frm.Modal AndAlso frm IsNot gFrmプリント範囲 AndAlso frm.Visible Then
+                        frm.DialogResult = DialogResult.Cancel
                     End If
                 Next
             End Sub
         tmr.Start()
         actStep()
         tmr.Stop()
+        Assert.True(blnFound, strType & " did not appear")
         Return strText
     End Function
+
+    ''' <summary>
+    ''' Runs the step and answers its file dialog: saves as strFile, or cancels when it is Nothing.
+    ''' </summary>
+    Public Sub subSave(ByVal strFile As String, ByVal actStep As Action)
+        fncModal("DialogForm",
+            Sub(f)
+                If strFile Is Nothing Then
+                    fncControl(Of Button)(f, "Cancel").PerformClick()
+                Else
+                    f.ActiveControl.Text = strFile
+                    fncControl(Of Button)(f, "Save").PerformClick()
+                End If
+            End Sub, actStep)
+    End Sub
 
     ''' <summary>
     ''' The control of the window (or its children) that shows strText.
@@ -147,5 +168,28 @@ Module TestHelper
             If ctlFound IsNot Nothing Then Return ctlFound
         Next
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' F5: the pages that the preview shows (the test then closes it).
+    ''' </summary>
+    Public Function fncPreview() As Document.Document
+        Dim doc As Document.Document = Nothing
+        fncModal("mFrmRptPrint",
+            Sub(f)
+                doc = fncControl(Of Viewer)(f).Document
+                f.Close()
+            End Sub,
+            Sub() subKey(gFrmプリント範囲, Keys.F5))
+        Return doc
+    End Function
+
+    ''' <summary>
+    ''' The printed lines of the pages as read: the trimmed texts of each page by row (Y) and then by X.
+    ''' </summary>
+    Public Function fncLines(ByVal doc As Document.Document) As List(Of String)
+        Return doc.Pages.SelectMany(
+            Function(p) p.Items.Where(Function(it) it.Text.Trim <> "").GroupBy(Function(it) Math.Round(it.Y * 20)).OrderBy(Function(g) g.Key).
+                Select(Function(g) String.Join(" ", g.OrderBy(Function(it) it.X).Select(Function(it) it.Text.Trim)))).ToList
     End Function
 End Module

@@ -454,10 +454,6 @@ Namespace Frmプリント範囲
             Dim chk As CheckBox = CType(sender, CheckBox)
             Dim intG As Integer = CInt(chk.Tag) \ 10
             Dim intN As Integer = CInt(chk.Tag) Mod 10
-            ' 構造体はコピーで書換えて配列へ戻す（呼出し側と同じ配列）
-            Dim objData As Object = gudtチェックボックス項目Data(intG)
-            GetType(チェックボックス項目).GetField("mblnchkNm" & intN & "_Chk").SetValue(objData, chk.Checked)
-            gudtチェックボックス項目Data(intG) = CType(objData, チェックボックス項目)
             If intG = 1 Then
                 RaiseEvent Frmプリント範囲_Chk1Chg(intN)
             Else

@@ -210,9 +210,6 @@ Namespace Frmモニター明細
                     strWhere = strWhere & " AND M." & fnc条件列(i) & " IN (" & strIN & ")"
                 End If
             Next
-            If gblnURIAG_ERR = False Then
-                strWhere = strWhere & " AND M.DELDATE <> 99999999"
-            End If
             Return strWhere
         End Function
 

@@ -27,9 +27,7 @@ Namespace NnsTextBox
             Dim decValue As Decimal
             Dim dtbValue As Date
             If NnsMode = 1 Then
-                blnOK = Date.TryParseExact(Text.Trim, New String() {"yyyy/MM/dd", "yyyy/M/d", "yyyyMMdd"}, _
-                                           Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtbValue)
-                If blnOK Then Text = Format(dtbValue, "yyyy/MM/dd")
+                blnOK = Date.TryParseExact(Text.Trim, "yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtbValue)
             Else
                 blnOK = Decimal.TryParse(Text, decValue) AndAlso decValue >= NnsMinValue AndAlso decValue <= NnsMaxValue
             End If

@@ -10,7 +10,6 @@ Namespace clsSNAME
             Dim mintKAISYA As Integer
             Dim mintMAIN As Integer
             Dim mlngSUB As Long
-            Dim mstrNM As String
             Dim mdecVALUE1 As Decimal
         End Structure
         Public mudtSNAME(0) As Data
@@ -18,13 +17,12 @@ Namespace clsSNAME
         Public mobjcommDB As clsCommDB
 
         ''' <summary>
-        ''' Reads the name and VALUE1 of mudtSNAME(0). False when there is no such row.
+        ''' Reads VALUE1 of mudtSNAME(0). False when there is no such row.
         ''' </summary>
         Public Function fncその他名_get() As Boolean
             With mudtSNAME(0)
-                Dim dtb As DataTable = clsCommDB.fncSQL_Get(mcnnMate, "SELECT NM, VALUE1 FROM SNAME WHERE KAISYA = :P0 AND MAIN = :P1 AND SUB = :P2", .mintKAISYA, .mintMAIN, .mlngSUB)
+                Dim dtb As DataTable = clsCommDB.fncSQL_Get(mcnnMate, "SELECT VALUE1 FROM SNAME WHERE KAISYA = :P0 AND MAIN = :P1 AND SUB = :P2", .mintKAISYA, .mintMAIN, .mlngSUB)
                 If dtb.Rows.Count = 0 Then Return False
-                .mstrNM = dtb.Rows(0)("NM").ToString
                 .mdecVALUE1 = CDec(dtb.Rows(0)("VALUE1"))
             End With
             Return True

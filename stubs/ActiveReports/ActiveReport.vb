@@ -4,9 +4,9 @@
 ' their DataField, raises each section's Format and lays the sections out on pages (Document).
 '
 ' .rpx: <Report PageWidth PageHeight Margin FontName FontSize>
-'         <Section Type="PageHeader|GroupHeader|Detail|GroupFooter|PageFooter" Name Height [DataField] [BackColor]>
+'         <Section Type="PageHeader|GroupHeader|Detail|GroupFooter|PageFooter" Name Height [DataField]>
 '           <Label|TextBox Name Left Top Width Height [Text] [DataField] [Visible] [FontName] [FontSize] [Bold]
-'                          [Align=Left|Center|Right] [SummaryType=PageCount] [SummaryRunning=None|Group|All]/>
+'                          [Align=Left|Center|Right] [SummaryType=PageCount] [SummaryRunning=None|All]/>
 '           <Line Name X1 Y1 X2 Y2 [Weight] [Visible]/>
 '       Positions are inches inside the margins; section Top is relative to the section.
 Imports System.Xml
@@ -67,7 +67,6 @@ Namespace DataDynamics.ActiveReports
 
         Private mpage As Page
         Private msngY As Single
-        Private mlstGrpStart As New List(Of Integer)
 
 #Region "レイアウト読込"
         Public Sub LoadLayout(ByVal typ As Type, ByVal strResource As String)
@@ -93,12 +92,10 @@ Namespace DataDynamics.ActiveReports
                     Case "GroupHeader" : sec = New GroupHeader With {.DataField = fncStr(xSec, "DataField", "")}
                     Case "Detail" : sec = New Detail
                     Case "GroupFooter" : sec = New GroupFooter
-                    Case "PageFooter" : sec = New PageFooter
-                    Case Else : Throw New FormatException("セクションの種類が不正です: " & xSec.GetAttribute("Type"))
+                    Case Else : sec = New PageFooter
                 End Select
                 sec.Name = xSec.GetAttribute("Name")
                 sec.Height = fncSng(xSec, "Height", 0)
-                If xSec.HasAttribute("BackColor") Then sec.BackColor = Color.FromName(xSec.GetAttribute("BackColor"))
                 For Each xCtl As XmlElement In xSec.ChildNodes.OfType(Of XmlElement)()
                     sec.Controls.Add(fncControl(xCtl, strFont, sngSize))
                 Next
@@ -112,7 +109,7 @@ Namespace DataDynamics.ActiveReports
                 Case "Line"
                     ctl = New Line With {.X1 = fncSng(x, "X1", 0), .Y1 = fncSng(x, "Y1", 0), .X2 = fncSng(x, "X2", 0),
                                          .Y2 = fncSng(x, "Y2", 0), .LineWeight = fncSng(x, "Weight", 1)}
-                Case "Label", "TextBox"
+                Case Else
                     Dim txt As TextControl
                     If x.Name = "Label" Then
                         txt = New Label
@@ -133,8 +130,6 @@ Namespace DataDynamics.ActiveReports
                         End Select
                     End With
                     ctl = txt
-                Case Else
-                    Throw New FormatException("コントロールの種類が不正です: " & x.Name)
             End Select
             With ctl
                 .Name = x.GetAttribute("Name")
@@ -165,7 +160,6 @@ Namespace DataDynamics.ActiveReports
         Public Sub Run()
             _Document = New Global.DataDynamics.ActiveReports.Document.Document
             mpage = Nothing
-            mlstGrpStart.Clear()
             RaiseEvent DataInitialize(Me, EventArgs.Empty)
 
             Dim lstH As List(Of GroupHeader) = Sections.OfType(Of GroupHeader)().ToList()
@@ -195,7 +189,6 @@ Namespace DataDynamics.ActiveReports
                 Dim dicNow As Dictionary(Of String, Object) = Fields.fncSnapshot()
                 For h As Integer = k To lstH.Count - 1
                     subPut(lstH(h), dicNow)
-                    If h = 0 Then mlstGrpStart.Add(_Document.Pages.Count - 1)
                 Next
                 If secD IsNot Nothing Then subPut(secD, dicNow)
                 dicPrev = Fields.fncSnapshot()
@@ -297,18 +290,13 @@ Namespace DataDynamics.ActiveReports
             Next
         End Sub
 
-        ''' <summary>頁番号の確定：All=通し頁、None=総頁数、Group=最外グループ内の頁</summary>
+        ''' <summary>頁番号の確定：All=通し頁、None=総頁数</summary>
         Private Sub subPageNumbers()
             Dim intTotal As Integer = _Document.Pages.Count
             For p As Integer = 0 To intTotal - 1
-                Dim intStart As Integer = 0
-                For Each s As Integer In mlstGrpStart
-                    If s <= p Then intStart = s
-                Next
                 For Each it As PageItem In _Document.Pages(p).Items
                     Select Case it.Role
                         Case SummaryRunning.None + 1 : it.Text = intTotal.ToString()
-                        Case SummaryRunning.Group + 1 : it.Text = (p - intStart + 1).ToString()
                         Case SummaryRunning.All + 1 : it.Text = (p + 1).ToString()
                     End Select
                 Next

@@ -29,7 +29,7 @@ Namespace DataDynamics.ActiveReports.Document
         Public Property Alignment As StringAlignment
         Public Property LineWeight As Single = 1
         Public Property Color As Color = Color.Black
-        ''' <summary>0=なし、1=総頁数、2=グループ内頁、3=通し頁（Run の最後に Text を確定）</summary>
+        ''' <summary>0=なし、1=総頁数、2=通し頁（Run の最後に Text を確定）</summary>
         Public Property Role As Integer
     End Class
 
@@ -131,21 +131,18 @@ Namespace DataDynamics.ActiveReports.Document
             Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "spool", strSafe)
         End Function
 
-        ''' <summary>全ページをプリンターへ送る（スプールフォルダに PNG を書く）。書いたファイルを返す。</summary>
-        Public Function Print(ByVal strPrinterName As String) As List(Of String)
+        ''' <summary>全ページをプリンターへ送る（スプールフォルダに PNG を書く）。</summary>
+        Public Sub Print(ByVal strPrinterName As String)
             Dim strDir As String = SpoolFolder(strPrinterName)
             Directory.CreateDirectory(strDir)
             Dim strStamp As String = Now.ToString("yyyyMMddHHmmss")
-            Dim lst As New List(Of String)
             For p As Integer = 0 To Pages.Count - 1
                 Dim strFile As String = Path.Combine(strDir, strStamp & "_" & (p + 1).ToString("000") & ".png")
                 Using bmp As Bitmap = Pages(p).ToBitmap(PrintDpi)
                     bmp.Save(strFile, Imaging.ImageFormat.Png)
                 End Using
-                lst.Add(strFile)
             Next
-            Return lst
-        End Function
+        End Sub
 
         ''' <summary>全ページを PDF に書き出す（1ページ＝ページ全面の画像1枚）</summary>
         Public Sub ExportPdf(ByVal strFile As String)

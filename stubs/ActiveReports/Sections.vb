@@ -3,11 +3,10 @@
 ' その上のコントロール（Label / TextBox / Line）。単位はすべてインチ（Single）。
 Namespace DataDynamics.ActiveReports
 
-    ''' <summary>ページ番号系 TextBox の集計範囲（All=通し頁, None=総頁数, Group=最外グループ内の頁）</summary>
+    ''' <summary>ページ番号系 TextBox の集計範囲（All=通し頁, None=総頁数）</summary>
     Public Enum SummaryRunning
         None = 0
-        Group = 1
-        All = 2
+        All = 1
     End Enum
 
 #Region "コントロール"

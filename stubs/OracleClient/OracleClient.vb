@@ -6,7 +6,6 @@
 Namespace System.Data.OracleClient
 
     Public Class OracleConnection
-        Implements IDisposable
         Public ConnectionString As String
         Friend mcnnSqlite As SqliteConnection
 
@@ -41,10 +40,6 @@ Namespace System.Data.OracleClient
         Public Sub Close()
             If mcnnSqlite IsNot Nothing Then mcnnSqlite.Close()
         End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
-        End Sub
     End Class
 
     Public Class OracleException
@@ -72,7 +67,6 @@ Namespace System.Data.OracleClient
     End Class
 
     Public Class OracleCommand
-        Implements IDisposable
         Public CommandText As String
         Public Connection As OracleConnection
         Public ReadOnly Parameters As New OracleParameterCollection
@@ -91,42 +85,9 @@ Namespace System.Data.OracleClient
             Return cmd
         End Function
 
-        Public Function ExecuteReader() As OracleDataReader
-            Return New OracleDataReader(fncSqlite().ExecuteReader())
-        End Function
-
         Public Function ExecuteScalar() As Object
             Return fncSqlite().ExecuteScalar()
         End Function
-
-        Public Function ExecuteNonQuery() As Integer
-            Return fncSqlite().ExecuteNonQuery()
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
-    End Class
-
-    Public Class OracleDataReader
-        Implements IDisposable
-        Private mdr As SqliteDataReader
-        Friend Sub New(ByVal dr As SqliteDataReader)
-            mdr = dr
-        End Sub
-        Public Function Read() As Boolean
-            Return mdr.Read()
-        End Function
-        Default Public ReadOnly Property Item(ByVal strName As String) As Object
-            Get
-                Return mdr(strName)
-            End Get
-        End Property
-        Public Sub Close()
-            mdr.Close()
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mdr.Close()
-        End Sub
     End Class
 
     Public Class OracleDataAdapter

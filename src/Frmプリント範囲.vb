@@ -408,6 +408,8 @@ Namespace Frmプリント範囲
                 CntFP.mcntFPstrMsg = Trim(gudt項目Data(intSlot).mstrMemo1)
                 CntFP.cntsubFP_Disp(5)
             End If
+            ' A box is entered with its text selected, so typing replaces it (Mono selects only on the first entry).
+            CType(sender, TextBox).SelectAll()
             RaiseEvent Frmプリント範囲_Got(intSlot)
         End Sub
 

@@ -29,6 +29,25 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub Enter_MovesToTheNextBox_WithItsTextSelected_EveryTime()
+        subInit()
+        subRun(
+            Sub()
+                With gFrmプリント範囲
+                    subFocus(gFrmプリント範囲)
+                    For i As Integer = 1 To 2
+                        .txt店舗From.Focus()
+                        subKey(.txt店舗From, Keys.Enter)
+                        Assert.True(.txt店舗To.Focused)
+                        Assert.Equal("99999", .txt店舗To.SelectedText)
+                        ' Typed over: the caret stands at the end.
+                        .txt店舗To.Select(5, 0)
+                    Next
+                End With
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ShiftF5_SetsThePrinter_ForF6AndTheNextStart()
         Dim strSpool As String = Path.Combine(strBin, "spool", "倉庫プリンター")
         If Directory.Exists(strSpool) Then Directory.Delete(strSpool, True)

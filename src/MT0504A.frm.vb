@@ -1242,7 +1242,7 @@ Public Class mFrmMT0504A
                     .txt店舗From.Focus()
                     .txt店舗From.SelectAll()
                 Else
-                    .txt年月日From.Focus()
+                    .txt日付From.Focus()
                     .txt日付From.SelectAll()
                 End If
             Else

@@ -86,7 +86,10 @@ Public Class DialogTests
                         fncControl(Of Button)(f, "OK").PerformClick()
                     End Sub,
                     Sub() fncControl(Of Button)(gFrmプリント範囲, "自由選択").PerformClick())
+                gFrmプリント範囲.txtテンダーTo.Focus()
                 strLines = fncLines(fncPreview())
+                ' After the output the focus goes back to the date, the first box.
+                Assert.Same(gFrmプリント範囲.txt日付From, gFrmプリント範囲.ActiveControl)
             End Sub)
         Assert.Contains("店舗 1 本店", strLines)
         Assert.DoesNotContain("店舗 2 駅前店", strLines)

@@ -515,6 +515,8 @@ Namespace Frmプリント範囲
                 CntHP.mcntHP_NAME(8) = Format(lngTanto, "00000")
                 CntHP.mcntHP_Disp()
             End If
+            ' The box gets its focus back: without a window manager Mono's InputBox leaves none, and no key works.
+            If Me.ActiveControl IsNot Nothing Then Me.ActiveControl.Focus()
         End Sub
 
         ''' <summary>

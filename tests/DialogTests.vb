@@ -8,8 +8,10 @@ Public Class DialogTests
         subInit()
         subRun(
             Sub()
+                subFocus(gFrmプリント範囲)
                 sub担当者("7")
                 Assert.Equal("00007", gFrmプリント範囲.CntHP.mcntHP_NAME(8))
+                Assert.True(gFrmプリント範囲.ActiveControl.Focused)
                 sub担当者("abc")
                 Assert.Equal("00007", gFrmプリント範囲.CntHP.mcntHP_NAME(8))
             End Sub)

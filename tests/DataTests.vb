@@ -21,7 +21,7 @@ Public Class DataTests
     ''' <summary>
     ''' F8 on the conditions, saved in the file dialog as strFile; the lines written, Nothing for none.
     ''' </summary>
-    Public Shared Function fncCSV(ByVal strTenpo As String, ByVal strDate As String, Optional ByVal strTender As String = "1-10", Optional ByVal strFile As String = Nothing) As String()
+    Private Shared Function fncCSV(ByVal strTenpo As String, ByVal strDate As String, Optional ByVal strTender As String = "1-10", Optional ByVal strFile As String = Nothing) As String()
         If strFile Is Nothing Then strFile = strCSV
         If File.Exists(strFile) Then File.Delete(strFile)
         sub条件(strTenpo, strDate, strTender)

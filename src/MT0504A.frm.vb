@@ -814,7 +814,7 @@ Public Class mFrmMT0504A
         If mXml画面定義.Xml年月日５ = Nothing Then
         Else
             splitText = Split((mXml画面定義.Xml年月日５), ",")
-            sub各項目定義変換処理(splitText, 23)
+            sub各項目定義変換処理(splitText, 24)
         End If
 
         '##１店舗コード
@@ -1166,9 +1166,9 @@ Public Class mFrmMT0504A
             FindRow.Item("KOSU") = CDec(FindRow.Item("KOSU")) + CDec(Row.Item("DATA2"))
             FindRow.Item("KINGAKU") = CDec(FindRow.Item("KINGAKU")) + CDec(Row.Item("DATA3"))
 
-            ' A blank MEMO1 does not overwrite one already stored from an earlier row of the same
-            ' slip.
-            If String.IsNullOrEmpty(CStr(Row.Item("MEMO1")).Trim) Then
+            ' A blank or NULL MEMO1 does not overwrite one already stored from an earlier row of
+            ' the same slip.
+            If String.IsNullOrEmpty(Row.Item("MEMO1").ToString.Trim) Then
             Else
                 FindRow.Item("MEMO1") = CStr(Row.Item("MEMO1"))
             End If

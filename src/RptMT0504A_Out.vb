@@ -887,9 +887,7 @@ Public Class RptMT0504A_Out
 
                         lblSUM_D_KOSU.Text = Format(mRow_Tender("KOSU"), "###,##0")
                         lblSUM_D_URKEIS.Text = Format(mRow_Tender("KINGAKU"), "###,##0")
-                        ' MEMO1 is assigned to Text without conversion, so a DBNull value would
-                        ' fail the cast to String.
-                        lblMEMO1.Text = mRow_Tender("MEMO1")
+                        lblMEMO1.Text = mRow_Tender("MEMO1").ToString
                     Case 1
                         lblKAMOKUNM_1.Text = FncSNAME_Get(7, 1) '科目名
                         lblSUM_T_KIN_1.Text = Format(mRow_Tender("KINGAKU"), "###,##0")

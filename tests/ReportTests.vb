@@ -8,7 +8,8 @@ Public Class ReportTests
     <Fact>
     Public Sub F5_ShowsTheReport_GroupedByStoreAndSlip_WithLinesTotalsAndTenders()
         Dim doc As Document.Document = Nothing
-        subInit()
+        ' Slip 102 has no memo: Oracle keeps an empty memo as NULL.
+        subInit("UPDATE URIAGE_T SET MEMO1 = NULL WHERE DENP = 102")
         subRun(
             Sub()
                 DataTests.sub条件("1-2", "2026/12/14-2026/12/14")

@@ -693,8 +693,8 @@ Public Class RptMT0504A_Out
        End If
 
        ' gDBTableT is keyed differently from gdtbTender. Company comes first, date comes before
-       ' store, and customer, DDATE and line number GYO are added before a trailing 0. The ten
-       ' values must match that table's primary key in number and order.
+       ' store, and customer, DDATE and line number 1 (the slip's total row) are added before a
+       ' trailing 0. The ten values must match that table's primary key in number and order.
        ReDim objKey(9)
 
        objKey(0) = gintIni会社
@@ -705,7 +705,7 @@ Public Class RptMT0504A_Out
        objKey(5) = mRow_M("KYAKU")
        objKey(6) = mRow_M("DDATE")
        objKey(7) = mRow_M("DENP")
-       objKey(8) = mRow_M("GYO")
+       objKey(8) = 1
        objKey(9) = 0
 
        mRow_Tender = gDBTableT.Rows.Find(objKey)

@@ -70,11 +70,14 @@ Public Class ReportTests
     <Fact>
     Public Sub Report_Conditions_FixedStore_AndHiddenColumns()
         Dim strLines As List(Of String) = Nothing
-        subInit()
+        ' Line 1 of slip 201 is another staff's, so staff 3 leaves only its line 2.
+        subInit("UPDATE URIAGE_M SET TANTO = 4 WHERE DENP = 201 AND GYO = 1")
         File.WriteAllText(str初期設定, File.ReadAllText(str初期設定).Replace("<Xml処理店舗>99999<", "<Xml処理店舗>2<").Replace("<Xml下代表示>1<", "<Xml下代表示>0<"))
         subRun(
             Sub()
                 DataTests.sub条件("1-1", "2026/12/14-2026/12/14")
+                gFrmプリント範囲.txt担当者From.Text = "3"
+                gFrmプリント範囲.txt担当者To.Text = "3"
                 strLines = fncLines(fncPreview())
             End Sub)
         ' A fixed store queries that store and prints the entered store with no To; the date has its range.
@@ -84,7 +87,9 @@ Public Class ReportTests
         Assert.Contains(strLines, Function(s) s.StartsWith("処理日: 2026/12/14 ～ 2026/12/14 "))
         ' 下代表示 0 hides the cost columns; tax-free and EOS off hide theirs.
         Assert.Contains("行 商品コード 仕入先 部門 名　称 数量 売単価 値引 売上合計 税抜売上", strLines)
-        Assert.Contains("1 4901234567896 200 20 洗濯洗剤 2 600 100 1,100 1,000", strLines)
+        Assert.Contains("2 4901234567897 200 30 Ｔシャツ白Ｍ 1 1,500 0 1,500 1,364", strLines)
+        ' The slip's customer layer comes from its total row, which is line 1's.
+        Assert.Contains("2026/12/14 11:00 1 201 売上 1002 ： 佐藤　花子 3 3 田中　三郎 3 法人", strLines)
     End Sub
 
     <Fact>

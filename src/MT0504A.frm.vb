@@ -2026,7 +2026,7 @@ Public Class mFrmMT0504A
                 End If
             End If
             If gudt項目Data(14).mintFlag = 1 Then
-                If CLng(gFrmプリント範囲.txtレポートFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレポートTo.Text) >= 9999 Then
+                If CLng(gFrmプリント範囲.txtレポートFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレポートTo.Text) >= 9999999 Then
                 Else
                     .gPara基本(20).blnWhereFlag = True
                     If gudt項目Data(14).mintToTxtFlag = 1 Then

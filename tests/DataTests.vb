@@ -32,10 +32,13 @@ Public Class DataTests
     <Fact>
     Public Sub F8_WritesTheSlipLinesOfTheConditions_AndTheSlipTotals()
         Dim strLines() As String = Nothing
-        subInit()
+        ' Slip 30000 is past the slip numbers 0-20000 asked for.
+        subInit("INSERT INTO URIAGE_M VALUES (1,20261214,1,1,1,0,20261214,30000,1,160000,0,4901234567894,100,10,1,11,1,1,4,1,1,90,150,0,150,139,90,0,0);" &
+            "INSERT INTO URIAGE_T VALUES (1,20261214,1,1,1,0,20261214,30000,1,1,150,0,0,0,0,' ',0);")
         subRun(
             Sub()
                 subFocus(gFrmプリント範囲)
+                gFrmプリント範囲.txtレポートTo.Text = "20000"
                 strLines = fncCSV("1-1", "2026/12/14-2026/12/14")
                 Assert.Equal("ＣＳＶ書出しを終了しました。", gFrmプリント範囲.CntFP.mcntFPstrMsg)
                 Assert.Equal(4D, CDec(gDBTableT.Rows.Find(New Object() {1, 20261214, 1, 1, 1, 1001, 20261214, 101, 1, 0})("DATA2")))

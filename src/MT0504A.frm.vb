@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Data.OracleClient
-Imports ActiveReports
+Imports DataDynamics.ActiveReports
 
 ''' <summary>
 ''' This form never takes input. The designer makes it disabled, 104x19, with no control box, icon

@@ -37,7 +37,7 @@ Namespace Frmプリント範囲
         End Structure
 
         Public Structure Command項目
-            Dim mstrConnand As String
+            Dim mstrCommand As String
         End Structure
 
         ''' <summary>

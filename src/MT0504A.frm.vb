@@ -519,10 +519,10 @@ Public Class mFrmMT0504A
     Private Sub subCommand_処理()
         ' An empty first command-line entry gives processing type 0. Val also gives 0 for text
         ' that does not start with a digit.
-        If gudtCommandData(1).mstrConnand = "" Then
+        If gudtCommandData(1).mstrCommand = "" Then
             gint処理タイプ = 0
         Else
-            gint処理タイプ = Val(gudtCommandData(1).mstrConnand)
+            gint処理タイプ = Val(gudtCommandData(1).mstrCommand)
         End If
 
     End Sub
@@ -1011,19 +1011,19 @@ Public Class mFrmMT0504A
             Select Case i
 
                 Case 0
-                    gudtCommandData(1).mstrConnand = strData(i)
+                    gudtCommandData(1).mstrCommand = strData(i)
 
                 Case 1
-                    gudtCommandData(2).mstrConnand = strData(i)
+                    gudtCommandData(2).mstrCommand = strData(i)
 
                 Case 2
-                    gudtCommandData(3).mstrConnand = strData(i)
+                    gudtCommandData(3).mstrCommand = strData(i)
 
                 Case 3
-                    gudtCommandData(4).mstrConnand = strData(i)
+                    gudtCommandData(4).mstrCommand = strData(i)
 
                 Case 4
-                    gudtCommandData(5).mstrConnand = strData(i)
+                    gudtCommandData(5).mstrCommand = strData(i)
 
             End Select
         Next

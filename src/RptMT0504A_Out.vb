@@ -506,7 +506,7 @@ Public Class RptMT0504A_Out
     End Sub
 
     '実データをフィールドへ受け渡し
-   Private Sub RptMT0504A_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+   Private Sub RptMT0504A_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
         '--------------------------------------------------------------------
         '機能：フィールドへのデータの取得
         '引数：なし
@@ -966,7 +966,7 @@ Public Class RptMT0504A_Out
         Dim intmax As Integer
         Dim mstrsort As String = " POSY "
 
-        Call subdtbTilet_New_Set(dtbTitle)
+        Call subdtbTitle_New_Set(dtbTitle)
         ' After Sub検索条件格納, intmax holds the index of the last row added, or -1 when none were
         ' added. With -1, Sub検索条件設定 prints nothing.
         intmax = -1
@@ -1150,7 +1150,7 @@ Public Class RptMT0504A_Out
     ''' "To"; DataTable column lookup falls back to case-insensitive matching, so both names reach
     ''' the same column.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
         'タイトル設定クリア
         dtbtitle.Clear()
         dtbtitle.Columns.Add("NAME", GetType(System.String))

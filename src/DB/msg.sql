@@ -1,4 +1,4 @@
--- The messages the jobs show (clsCommDB.FncGET_MSG).
+-- The messages the program shows (clsCommDB.FncGET_MSG).
 INSERT INTO MSG VALUES (15, '該当するデータがありません。');
 INSERT INTO MSG VALUES (17, '入力内容に誤りがあります。確認してください。');
 INSERT INTO MSG VALUES (20, 'ファイルの書出しでエラーが発生しました。');

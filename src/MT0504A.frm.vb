@@ -865,9 +865,7 @@ Public Class mFrmMT0504A
     '********************************************************************************
     '*  機能：Xml_to_項目Data処理（full数字）
     '********************************************************************************
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer
-        i = intI
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal i As Integer)
         ' CInt and CBool throw on non-numeric text, and a list shorter than 39 fields throws on
         ' the index. CBool accepts "0" and "1".
         gudtチェックボックス項目Data(i).mintFlag = CInt(strData(1))
@@ -879,44 +877,41 @@ Public Class mFrmMT0504A
         gudtチェックボックス項目Data(i).mblnchkNm1Flag = CBool(strData(7))
         gudtチェックボックス項目Data(i).mintchkNm1_X = CInt(strData(8))
         gudtチェックボックス項目Data(i).mintchkNm1_Y = CInt(strData(9))
-        gudtチェックボックス項目Data(i).mstrchkNm1 = CStr(strData(10)).Trim
+        gudtチェックボックス項目Data(i).mstrchkNm1 = strData(10).Trim
         gudtチェックボックス項目Data(i).mblnchkNm2Flag = CBool(strData(11))
         gudtチェックボックス項目Data(i).mintchkNm2_X = CInt(strData(12))
         gudtチェックボックス項目Data(i).mintchkNm2_Y = CInt(strData(13))
-        gudtチェックボックス項目Data(i).mstrchkNm2 = CStr(strData(14)).Trim
+        gudtチェックボックス項目Data(i).mstrchkNm2 = strData(14).Trim
         gudtチェックボックス項目Data(i).mblnchkNm3Flag = CBool(strData(15))
         gudtチェックボックス項目Data(i).mintchkNm3_X = CInt(strData(16))
         gudtチェックボックス項目Data(i).mintchkNm3_Y = CInt(strData(17))
-        gudtチェックボックス項目Data(i).mstrchkNm3 = CStr(strData(18)).Trim
+        gudtチェックボックス項目Data(i).mstrchkNm3 = strData(18).Trim
         gudtチェックボックス項目Data(i).mblnchkNm4Flag = CBool(strData(19))
         gudtチェックボックス項目Data(i).mintchkNm4_X = CInt(strData(20))
         gudtチェックボックス項目Data(i).mintchkNm4_Y = CInt(strData(21))
-        gudtチェックボックス項目Data(i).mstrchkNm4 = CStr(strData(22)).Trim
+        gudtチェックボックス項目Data(i).mstrchkNm4 = strData(22).Trim
         gudtチェックボックス項目Data(i).mblnchkNm5Flag = CBool(strData(23))
         gudtチェックボックス項目Data(i).mintchkNm5_X = CInt(strData(24))
         gudtチェックボックス項目Data(i).mintchkNm5_Y = CInt(strData(25))
-        gudtチェックボックス項目Data(i).mstrchkNm5 = CStr(strData(26)).Trim
+        gudtチェックボックス項目Data(i).mstrchkNm5 = strData(26).Trim
         gudtチェックボックス項目Data(i).mblnchkNm6Flag = CBool(strData(27))
         gudtチェックボックス項目Data(i).mintchkNm6_X = CInt(strData(28))
         gudtチェックボックス項目Data(i).mintchkNm6_Y = CInt(strData(29))
-        gudtチェックボックス項目Data(i).mstrchkNm6 = CStr(strData(30)).Trim
+        gudtチェックボックス項目Data(i).mstrchkNm6 = strData(30).Trim
         gudtチェックボックス項目Data(i).mblnchkNm7Flag = CBool(strData(31))
         gudtチェックボックス項目Data(i).mintchkNm7_X = CInt(strData(32))
         gudtチェックボックス項目Data(i).mintchkNm7_Y = CInt(strData(33))
-        gudtチェックボックス項目Data(i).mstrchkNm7 = CStr(strData(34)).Trim
+        gudtチェックボックス項目Data(i).mstrchkNm7 = strData(34).Trim
         gudtチェックボックス項目Data(i).mblnchkNm8Flag = CBool(strData(35))
         gudtチェックボックス項目Data(i).mintchkNm8_X = CInt(strData(36))
         gudtチェックボックス項目Data(i).mintchkNm8_Y = CInt(strData(37))
-        gudtチェックボックス項目Data(i).mstrchkNm8 = CStr(strData(38)).Trim
+        gudtチェックボックス項目Data(i).mstrchkNm8 = strData(38).Trim
     End Sub
     ''' <summary>
     ''' This uses the same layout as the check box entries. The radio entries begin with a
     ''' full-width space before Dummy, which does no harm because field 0 is not read.
     ''' </summary>
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-
-        Dim i As Integer
-        i = intI
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal i As Integer)
         gudtラジオボックス項目Data(i).mintFlag = CInt(strData(1))
         gudtラジオボックス項目Data(i).mstrGbxNm = strData(2)
         gudtラジオボックス項目Data(i).mintLocationX = CInt(strData(3))
@@ -926,35 +921,35 @@ Public Class mFrmMT0504A
         gudtラジオボックス項目Data(i).mblnchkNm1Flag = CBool(strData(7))
         gudtラジオボックス項目Data(i).mintchkNm1_X = CInt(strData(8))
         gudtラジオボックス項目Data(i).mintchkNm1_Y = CInt(strData(9))
-        gudtラジオボックス項目Data(i).mstrchkNm1 = CStr(strData(10)).Trim
+        gudtラジオボックス項目Data(i).mstrchkNm1 = strData(10).Trim
         gudtラジオボックス項目Data(i).mblnchkNm2Flag = CBool(strData(11))
         gudtラジオボックス項目Data(i).mintchkNm2_X = CInt(strData(12))
         gudtラジオボックス項目Data(i).mintchkNm2_Y = CInt(strData(13))
-        gudtラジオボックス項目Data(i).mstrchkNm2 = CStr(strData(14)).Trim
+        gudtラジオボックス項目Data(i).mstrchkNm2 = strData(14).Trim
         gudtラジオボックス項目Data(i).mblnchkNm3Flag = CBool(strData(15))
         gudtラジオボックス項目Data(i).mintchkNm3_X = CInt(strData(16))
         gudtラジオボックス項目Data(i).mintchkNm3_Y = CInt(strData(17))
-        gudtラジオボックス項目Data(i).mstrchkNm3 = CStr(strData(18)).Trim
+        gudtラジオボックス項目Data(i).mstrchkNm3 = strData(18).Trim
         gudtラジオボックス項目Data(i).mblnchkNm4Flag = CBool(strData(19))
         gudtラジオボックス項目Data(i).mintchkNm4_X = CInt(strData(20))
         gudtラジオボックス項目Data(i).mintchkNm4_Y = CInt(strData(21))
-        gudtラジオボックス項目Data(i).mstrchkNm4 = CStr(strData(22)).Trim
+        gudtラジオボックス項目Data(i).mstrchkNm4 = strData(22).Trim
         gudtラジオボックス項目Data(i).mblnchkNm5Flag = CBool(strData(23))
         gudtラジオボックス項目Data(i).mintchkNm5_X = CInt(strData(24))
         gudtラジオボックス項目Data(i).mintchkNm5_Y = CInt(strData(25))
-        gudtラジオボックス項目Data(i).mstrchkNm5 = CStr(strData(26)).Trim
+        gudtラジオボックス項目Data(i).mstrchkNm5 = strData(26).Trim
         gudtラジオボックス項目Data(i).mblnchkNm6Flag = CBool(strData(27))
         gudtラジオボックス項目Data(i).mintchkNm6_X = CInt(strData(28))
         gudtラジオボックス項目Data(i).mintchkNm6_Y = CInt(strData(29))
-        gudtラジオボックス項目Data(i).mstrchkNm6 = CStr(strData(30)).Trim
+        gudtラジオボックス項目Data(i).mstrchkNm6 = strData(30).Trim
         gudtラジオボックス項目Data(i).mblnchkNm7Flag = CBool(strData(31))
         gudtラジオボックス項目Data(i).mintchkNm7_X = CInt(strData(32))
         gudtラジオボックス項目Data(i).mintchkNm7_Y = CInt(strData(33))
-        gudtラジオボックス項目Data(i).mstrchkNm7 = CStr(strData(34)).Trim
+        gudtラジオボックス項目Data(i).mstrchkNm7 = strData(34).Trim
         gudtラジオボックス項目Data(i).mblnchkNm8Flag = CBool(strData(35))
         gudtラジオボックス項目Data(i).mintchkNm8_X = CInt(strData(36))
         gudtラジオボックス項目Data(i).mintchkNm8_Y = CInt(strData(37))
-        gudtラジオボックス項目Data(i).mstrchkNm8 = CStr(strData(38)).Trim
+        gudtラジオボックス項目Data(i).mstrchkNm8 = strData(38).Trim
 
     End Sub
 
@@ -963,10 +958,7 @@ Public Class mFrmMT0504A
     '********************************************************************************
     '*  機能：Xml_to_項目Data処理（full数字）
     '********************************************************************************
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer
-
-        i = intI
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal i As Integer)
         gudt項目Data(i).mstrName = strData(1)
         gudt項目Data(i).mintFlag = CInt(strData(2))
         gudt項目Data(i).mintKey = CInt(strData(3))
@@ -986,9 +978,9 @@ Public Class mFrmMT0504A
             gudt項目Data(i).mintToTxtFlag = 0
         End If
         '品番は文字列のまま
-        If intI = 16 Then
+        If i = 16 Then
             gudt項目Data(i).mstrInitFrom = strData(13)
-            gudt項目Data(i).mstrInitTo = CStr(strData(14)).Trim
+            gudt項目Data(i).mstrInitTo = strData(14).Trim
         Else
             ' Leading zeros are accepted, so "0000000099999" becomes 99999.
             gudt項目Data(i).mlngInitFrom = CLng(strData(13))
@@ -1034,10 +1026,7 @@ Public Class mFrmMT0504A
     ''' Field 0 is a tag padded with spaces such as "CSV  ", so it is trimmed. Fields 1 to 30 are
     ''' kept as written.
     ''' </summary>
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-
-        Dim i As Integer
-        i = intI
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm0 = strData(0).Trim
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm1 = strData(1)
@@ -1378,7 +1367,6 @@ Public Class mFrmMT0504A
     ''' show messages 21, 23 and 20 instead.
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
-        Dim strFILE As String
         Dim intStatus As Integer
         '開始表示
         With gobjCommDB
@@ -1401,7 +1389,6 @@ Public Class mFrmMT0504A
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFILE = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
         Dim blnBookWrite As Boolean
         Select Case intStatus
@@ -1456,7 +1443,6 @@ Public Class mFrmMT0504A
     Private Function fncCSV_Write_All() As Boolean
         Dim blnColumnFind As Boolean
         fncCSV_Write_All = True
-        Dim ColumnCount As Integer = gDBTableM.Columns.Count
 
         Dim WriteCount As Integer = 0
         Dim dRow As DataRow
@@ -1773,9 +1759,7 @@ Public Class mFrmMT0504A
                                 clsPrint = Nothing
                             End If
                         Else
-                            With gobjCommDB
-                                gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
-                            End With
+                            gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
                             .CntFP.cntsubFP_Disp(5)
                         End If
                     End If
@@ -2229,7 +2213,6 @@ Public Class mFrmMT0504A
     ''' chosen.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strFILE As String
         Dim intStatus As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -2238,7 +2221,6 @@ Public Class mFrmMT0504A
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
-        strFILE = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
         Select Case intStatus
             Case 0

@@ -513,8 +513,6 @@ Public Class RptMT0504A_Out
         '戻値：なし
         '備考：
         '--------------------------------------------------------------------
-       Dim intMaxCol As Integer = gDBTableM.Columns.Count
-       Dim intCtr As Integer = 0
        Dim mRow_Tender As DataRow
        Dim objKey(9) As Object
        Dim mBlnsyohn As Boolean
